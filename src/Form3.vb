@@ -61,6 +61,7 @@ Public Class Form3
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         displayflag = False
+        DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         DataGridView1.Columns.Clear()
         DataGridView1.AlternatingRowsDefaultCellStyle.BackColor = Color.LightBlue
         checkedcount = 0
@@ -602,7 +603,7 @@ Public Class Form3
                 If nn <> Maxraw + 1 Then MsgBox("RowHeaders Are Abnormal !!") : Exit Sub
             End If
             ' spline needs at least 4 points along each axis.
-            If (ccount - Mincolum + 1 < 4) Or (Maxraw + 1 < 4) Then
+            If (ccount - Mincolum < 4) Or (Maxraw + 1 < 4) Then
                 MsgBox("Minimum 4  Data Points　On the Table  are Required for the Caluculation. Please Add More Data!!")
                 Exit Sub
             End If
@@ -706,6 +707,7 @@ Public Class Form3
                 holddata(3, 1)
             End If
             '---------------------------------------------------------------------
+            DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
             If ((filetype = "type1" Or filetype = "type4") And (y2 - y1 = 1) And x2 - x1 = 1) Then
                 'create new columns and Rows 
                 DataGridView1.Columns.Clear()
