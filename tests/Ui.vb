@@ -7,7 +7,6 @@ Module Ui
 
     Function Open(Optional ByVal path As String = Nothing) As Form3
         dbfile = If(path, ShippedDb)
-        dbversion = "version line"
         Dim form As New Form3
         form.Show()
         Return form
