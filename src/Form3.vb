@@ -61,6 +61,7 @@ Public Class Form3
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         displayflag = False
+        DataGridView1.CurrentCell = Nothing
         DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         DataGridView1.Columns.Clear()
         DataGridView1.AlternatingRowsDefaultCellStyle.BackColor = Color.LightBlue
@@ -680,7 +681,7 @@ Public Class Form3
                         If i = 0 Then
                             tatescale(i) = num
                             i = i + 1
-                        ElseIf i > 0 And num <> tatescale(i) Then
+                        ElseIf i > 0 And num <> tatescale(i - 1) Then
                             tatescale(i) = num
                             i = i + 1
                             If i > 1 Then
@@ -707,6 +708,7 @@ Public Class Form3
                 holddata(3, 1)
             End If
             '---------------------------------------------------------------------
+            DataGridView1.CurrentCell = Nothing
             DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
             If ((filetype = "type1" Or filetype = "type4") And (y2 - y1 = 1) And x2 - x1 = 1) Then
                 'create new columns and Rows 
@@ -714,7 +716,7 @@ Public Class Form3
                 DataGridView1.Font = New Font("Black", 12, FontStyle.Bold)
                 DataGridView1.Columns.Add("Od DB Temp", "Od DB deg C")
                 DataGridView1.Columns.Add("Capacity", "Capacity")
-                If (x1 - Mincolum) < 0 Or (x2 - Mincolum) < 0 Then
+                If (x1 - Mincolum) < 0 Or (x2 - Mincolum) < 0 Or y2 > Maxraw Then
                     DataGridView1.Columns.Clear()
                     MsgBox(" Please Select Proper Range!!")
                     Exit Sub

@@ -110,8 +110,11 @@ Public Class Form3Tests
             Assert.Equal(6, grid.RowCount)
             Assert.Equal({"20", "22.4", "4.53", "4.02", "3.52", "3.05", "2.59", "2.16"}, grid.Rows(4).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
             Assert.StartsWith("UNIT :KW", form.Label7.Text)
+            ' A click on the grid's new row first must not cost the next table its last row.
+            grid.CurrentCell = grid.Item(2, 5)
             Assert.Empty(Display(form, "SMMS-280", "IDU-140"))
             Assert.Equal(8, grid.ColumnCount)
+            Assert.Equal({6, "20"}, {grid.RowCount, grid.Item(0, 4).Value})
             Assert.Equal("8.10", grid.Item(2, 1).Value)
         End Using
     End Sub

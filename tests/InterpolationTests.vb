@@ -53,6 +53,13 @@ Public Class InterpolationTests
             Assert.Equal({"Incorrect Range.Please Select 2 Columns and  2 Rows!!"}, Messages(Sub() form.Button2.PerformClick()))
             Assert.Equal(8, form.DataGridView1.ColumnCount)
             Assert.Equal({"6.20", "4.83"}, Cells(form.DataGridView1, 2, 1, 4, 1))
+            ' The last temperature with the grid's new row below it, clicked last; the next Display Data
+            ' still shows every row.
+            form.DataGridView1.CurrentCell = form.DataGridView1.Item(3, 5)
+            SelectBlock(form.DataGridView1, 2, 4, 3, 5)
+            Assert.Equal({" Please Select Proper Range!!"}, Messages(Sub() form.Button2.PerformClick()))
+            Form3Tests.Display(form, "SMMS-224", "IDU-112")
+            Assert.Equal(6, form.DataGridView1.RowCount)
         End Using
     End Sub
 
