@@ -87,8 +87,7 @@ Public Class Form3
             Dim row As DataGridViewRow
             Dim j As Integer
             Dim row1 As DataGridViewRow
-            Dim rowtemp(), tempraw() As String
-            Dim k As Integer
+            Dim rowtemp() As String
             Dim ex1 As Exception
             Erase Columnarray
             Try
@@ -200,7 +199,7 @@ Public Class Form3
     '-------------Save Data To TSV Format TXT File---------------------------------------------------
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         Dim m As Integer
-        Dim filenameTSV, txtline As String
+        Dim filenameTSV As String
         Dim checkfileisopen As IO.StreamWriter
         Dim ex, ex1 As Exception
         Dim n As Integer
@@ -458,11 +457,9 @@ Public Class Form3
         Dim dataflag As Boolean = False
         Dim num As Integer
         Dim tmpval As Integer = 0
-        Dim d1, d2, d3 As DataGridViewCell
         Dim clickedcellcount As Integer
         Dim tmpdupdata As Integer = 0
         Dim nn As Integer = 0
-        Dim selectedcolumns, selectedrows As Integer
         If displayflag = True Then
             ccount = DataGridView1.ColumnCount
             rcount = DataGridView1.RowCount
@@ -471,8 +468,6 @@ Public Class Form3
             x2 = 0
             y1 = 0
             y2 = 0
-            selectedcolumns = 0
-            selectedrows = 0
             ' x1/y1 and x2/y2 become the smallest and largest column and row indices among the
             ' selected cells, so the selection is treated as their bounding rectangle.
             For Each CollectionElement In DataGridView1.SelectedCells
@@ -1006,7 +1001,6 @@ Public Class Form3
         Dim resultdata(yokoscale(x1 - Mincolum) - yokoscale(x2 - Mincolum), (tatescale(y1) - tatescale(y2))) As Actualdata
         Dim crossarray2() As Actualdata
         Dim crosscoeflist2() As Coef
-        Dim coeflist2 As Single
         Dim v As Single
         Dim actualdata3(,) As Actualdata
         Dim coefresult(,) As Coef
@@ -1137,8 +1131,7 @@ Public Class Form3
         Dim n() As Single
         Dim f() As Single
         Dim g(), k(), b(), c(), d() As Single
-        Dim hh, xx, yy, result As Single
-        Dim i, j, l As Integer
+        Dim i As Integer
         num = crossdata.Length - 1
         ReDim h(num - 1)
         ReDim alpha(num - 1)
