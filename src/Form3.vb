@@ -96,7 +96,7 @@ Public Class Form3
                 readtextdbfile.Close()
                 ss = ss.Replace(vbCrLf, vbLf)
                 ss = ss.Replace(vbCr, vbLf)
-                ss.TrimEnd(Chr(10))
+                ss.TrimEnd(vbLf)
                 If Not ss Is Nothing Then
                     Textarray = ss.Split(vbLf)
                     For Each tmp In Textarray
@@ -242,7 +242,7 @@ Public Class Form3
                 tmpstr = ""
                 For i = 0 To (DataGridView1.RowCount - 2)
                     For m = 0 To (DataGridView1.ColumnCount - 1)
-                        tmpstr = tmpstr & DataGridView1.Item(m, i).Value & Chr(&H9)
+                        tmpstr = tmpstr & DataGridView1.Item(m, i).Value & vbTab
                     Next
                     checkfileisopen.WriteLine(tmpstr)
                     tmpstr = ""
@@ -361,7 +361,7 @@ Public Class Form3
                 readtextdbfile.Close()
                 ss = ss.Replace(vbCrLf, vbLf)
                 ss = ss.Replace(vbCr, vbLf)
-                ss.TrimEnd(Chr(10))
+                ss.TrimEnd(vbLf)
                 ComboBox1.Items.Clear()
                 ComboBox2.Items.Clear()
                 ComboBox1.Text = ""
@@ -409,7 +409,7 @@ Public Class Form3
                 readtextdbfile.Close()
                 ss = ss.Replace(vbCrLf, vbLf)
                 ss = ss.Replace(vbCr, vbLf)
-                ss.TrimEnd(Chr(10))
+                ss.TrimEnd(vbLf)
                 ComboBox2.Items.Clear()
                 ComboBox2.Text = ""
                 If Not ss Is Nothing Then
