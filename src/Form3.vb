@@ -200,7 +200,7 @@ Public Class Form3
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         Dim m As Integer
         Dim filenameTSV As String
-        Dim checkfileisopen As IO.StreamWriter
+        Dim writetsvfile As IO.StreamWriter
         Dim ex, ex1 As Exception
         Dim n As Integer
         Dim i As Integer
@@ -218,39 +218,39 @@ Public Class Form3
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             filenameTSV = SaveFileDialog1.FileName
             Try
-                checkfileisopen = New IO.StreamWriter((filenameTSV), True, System.Text.Encoding.Default)
+                writetsvfile = New IO.StreamWriter((filenameTSV), True, System.Text.Encoding.Default)
             Catch ex
                 MessageBox.Show("File for Saving/Opening Failure: " & ex.Message)
                 Exit Sub
             End Try
             Try
-                checkfileisopen.WriteLine(tmpstr)
+                writetsvfile.WriteLine(tmpstr)
                 For n = 0 To 1
                     tmpstr = tmpstr & firstcolumn(n) + vbTab
                 Next
-                checkfileisopen.WriteLine(tmpstr)
+                writetsvfile.WriteLine(tmpstr)
                 tmpstr = ""
                 For n = 0 To 1
                     tmpstr = tmpstr & firstline(n) + vbTab
                 Next
-                checkfileisopen.WriteLine(tmpstr)
+                writetsvfile.WriteLine(tmpstr)
                 tmpstr = ""
                 For m = 0 To (DataGridView1.ColumnCount - 1)
                     tmpstr = tmpstr & DataGridView1.Columns(m).HeaderText + vbTab
                 Next
-                checkfileisopen.WriteLine(tmpstr)
+                writetsvfile.WriteLine(tmpstr)
                 tmpstr = ""
                 For i = 0 To (DataGridView1.RowCount - 2)
                     For m = 0 To (DataGridView1.ColumnCount - 1)
                         tmpstr = tmpstr & DataGridView1.Item(m, i).Value & vbTab
                     Next
-                    checkfileisopen.WriteLine(tmpstr)
+                    writetsvfile.WriteLine(tmpstr)
                     tmpstr = ""
                 Next
             Catch ex1
                 MessageBox.Show("Saving Error: " & ex1.Message)
             Finally
-                checkfileisopen.Close()
+                writetsvfile.Close()
             End Try
         End If
     End Sub
@@ -996,7 +996,7 @@ Public Class Form3
         Dim i As Integer
         Dim j As Integer
         Dim crosscoeflist1() As Coef
-        Dim coeflist As Single
+        Dim meanvalue As Single
         Dim actualdata1((yokoscale(x1 - Mincolum) - 2) - yokoscale(x2 - Mincolum), Maxraw) As Actualdata
         Dim resultdata(yokoscale(x1 - Mincolum) - yokoscale(x2 - Mincolum), (tatescale(y1) - tatescale(y2))) As Actualdata
         Dim crossarray2() As Actualdata
@@ -1087,21 +1087,21 @@ Public Class Form3
                 ' and 2.04 give v = -0.02, which is 2% and so above 1%; the cell shows 2.020 in
                 ' red.
                 v = (DataGridView1.Item(j + 2, i * m + n).Value - resultdata(j, i).datavalue) / DataGridView1.Item(j + 2, i * m + n).Value
-                coeflist = (DataGridView1.Item(j + 2, i * m + n).Value + resultdata(j, i).datavalue) / 2
+                meanvalue = (DataGridView1.Item(j + 2, i * m + n).Value + resultdata(j, i).datavalue) / 2
                 If Math.Abs(v * 100) > 1.0 Then
                     ' Kilowatt categories keep three decimals, and the others, in watts, are
                     ' rounded to whole numbers, matching the units set in Label7.
                     If selectedcategory = "Multi(S-MMS/S-HRM)" Or selectedcategory = "MINI-S-MMS" Then
-                        DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:#0.000}", coeflist)
+                        DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:#0.000}", meanvalue)
                     Else
-                        DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:####0}", coeflist)
+                        DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:####0}", meanvalue)
                     End If
                     DataGridView1.Item(j + 2, i * m + n).Style.ForeColor = Color.Red
 
                 ElseIf selectedcategory = "Multi(S-MMS/S-HRM)" Or selectedcategory = "MINI-S-MMS" Then
-                    DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:#0.000}", coeflist)
+                    DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:#0.000}", meanvalue)
                 Else
-                    DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:####0}", coeflist)
+                    DataGridView1.Item(j + 2, i * m + n).Value = String.Format("{0,6:####0}", meanvalue)
                 End If
             Next
         Next
